@@ -59,11 +59,11 @@ Public Class UserTests
 
     <Fact>
     Public Sub VorhandeneDateiSetztRechte()
+        Call New clsUser().create_usertable("Meier")
         Dim ds As New DataSet
-        ds.Tables.Add("Users").Columns.Add("TGNummer")
-        ds.Tables(0).Columns.Add("Rolle")
-        ds.Tables(0).Columns.Add("EDOKA_MA_Nr")
-        ds.Tables(0).Rows.Add(EncryptText("Meier", "Selbstanzeigen"), "0", "4711")
+        ds.ReadXml(Datei)
+        ds.Tables(0).Rows(0)(1) = "0"
+        ds.Tables(0).Rows(0)(2) = "4711"
         ds.WriteXml(Datei)
 
         Assert.True(Pruefen("meier"))
