@@ -49,8 +49,9 @@ Public Class clsUser
             MsgBox("User-Datenbank ist nicht vorhanden und wird neu erstellt", MsgBoxStyle.Critical)
 
             ' Beim Anlegen der ersten Datenbank muss man zur Sicherheit ein Passwort eingeben.
+            ' Es steht in der Einstellung Einrichtungspasswort (PluginDocRetrival.dll.config).
             passwort = InputBox("Geben Sie das Passwort ein:")
-            If passwort <> "edokatools" Then
+            If Not passwort.Equals(ConfigurationManager.OpenExeConfiguration(GetType(clsUser).Assembly.Location).AppSettings.Settings("Einrichtungspasswort")?.Value) Then
                 Return (False)
             Else
                 create_usertable(user)

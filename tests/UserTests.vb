@@ -55,6 +55,17 @@ Public Class UserTests
         Assert.False(File.Exists(Datei))
         Assert.False(Pruefen("Tg123", ""))
         Assert.False(File.Exists(Datei))
+
+        ' Geänderte Einstellung: das bisherige Passwort gilt nicht mehr.
+        Dim einstellung = GetType(clsUser).Assembly.Location & ".config"
+        Dim text = File.ReadAllText(einstellung)
+        File.WriteAllText(einstellung, text.Replace("edokatools", "anders"))
+        Try
+            Assert.False(Pruefen("Tg123", "edokatools"))
+            Assert.False(File.Exists(Datei))
+        Finally
+            File.WriteAllText(einstellung, text)
+        End Try
     End Sub
 
     <Fact>
