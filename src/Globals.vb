@@ -14,7 +14,7 @@ Module Globals
     ''' </summary>
     ''' <returns></returns>
     Public Function ApplicationPath() As String
-        Return Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly.Location) & "\"
+        Return Path.GetDirectoryName(Assembly.GetEntryAssembly.Location) & "\"
     End Function
 
 End Module
